@@ -11,6 +11,7 @@ Namespace ASP
     ''' </summary>
     Public Class op_ophome_aspx
         Inherits Global.OP_OutPatientHome
+        Implements System.Web.SessionState.IRequiresSessionState
 
         ''' <summary>
         ''' These three are Shared, so they are filled once per application domain and reused by
@@ -61,21 +62,21 @@ Namespace ASP
         End Sub
 
         ''' <summary>
-        ''' Static text is written as slices that sit end to end in the resource. Each slice starts
-        ''' where the last one ended: 0+1813=1813, 1813+2316=4129, 4129+6215=10344, and so on up to
-        ''' 95847. Changing the length of one slice moves the offset of every slice after it,
+        ''' Static text is written as slices of the resource, which is ASP/OPHome.aspx itself. Each
+        ''' slice is the literal text between two of its expressions: 220+19, 293+304, 624+753, and
+        ''' so on up to 8929+9120. Changing the markup moves the offset of every slice after it,
         ''' including the literal controls further down.
         ''' </summary>
         Private Sub RenderHeadContent(ByVal writer As HtmlTextWriter, ByVal parameterContainer As Control)
-            Me.WriteUTF8ResourceString(writer, 0, 1813, True)
+            Me.WriteUTF8ResourceString(writer, 220, 19, True)
             ' Request("App") goes into the src attribute of the script tag, so it is
             ' attribute-encoded here. It supplies the path prefix for Scripts/OP/ophome.js.
             writer.Write(HttpUtility.HtmlAttributeEncode(Request("App")))
-            Me.WriteUTF8ResourceString(writer, 1813, 2316, True)
+            Me.WriteUTF8ResourceString(writer, 293, 304, True)
             ' This lands inside a quoted JavaScript string as CounterCode. If the session value is
             ' missing, nothing is written and the script gets ''.
             writer.Write(Session("OpCounter"))
-            Me.WriteUTF8ResourceString(writer, 4129, 6215, True)
+            Me.WriteUTF8ResourceString(writer, 624, 753, True)
             ' The month abbreviation follows the current culture, which InitializeCulture sets.
             ' This is the server's date. The date pickers below fill txtFDate and txtTDate from
             ' the browser clock instead.
@@ -84,7 +85,7 @@ Namespace ASP
             ' This must stay dd/MM/yyyy, the same pattern the script uses for the From and To
             ' fields.
             writer.Write(DateTime.Today.ToString("dd/MM/yyyy"))
-            Me.WriteUTF8ResourceString(writer, 10344, 493, True)
+            Me.WriteUTF8ResourceString(writer, 1510, 58, True)
             ' Server controls inside a content placeholder render with a container prefix on their
             ' id, so the jQuery selector has to use ClientID. option:eq(0) picks the first option
             ' by position.
@@ -93,7 +94,7 @@ Namespace ASP
             writer.Write(ddlBillSerial.ClientID)
             writer.Write(" option:eq(0)').prop(""selected"", true);" & vbCrLf & "                $('#")
             writer.Write(ddlType.ClientID)
-            Me.WriteUTF8ResourceString(writer, 10837, 835, True)
+            Me.WriteUTF8ResourceString(writer, 1767, 1960, True)
             writer.Write(ddlCustomer.ClientID)
             writer.Write(" option:eq(0)').prop(""selected"", true);" & vbCrLf & "                $('#")
             writer.Write(ddlBillSerial.ClientID)
@@ -102,21 +103,21 @@ Namespace ASP
             ' HoCode, UserCode and UserName are written once for each branch of the UserCode ==
             ' 'GST' test in the script. The branches differ only in the 'HS' or 'HU' suffix, so
             ' both copies must stay in step.
-            Me.WriteUTF8ResourceString(writer, 11672, 4950, True)
+            Me.WriteUTF8ResourceString(writer, 3926, 474, True)
             writer.Write(Session("HoCode"))
             writer.Write("';" & vbCrLf & "                var usCode = '")
             writer.Write(Session("UserCode"))
             writer.Write("';" & vbCrLf & "                var usname = '")
             writer.Write(Session("UserName"))
-            Me.WriteUTF8ResourceString(writer, 16622, 5398, True)
+            Me.WriteUTF8ResourceString(writer, 4542, 233, True)
             writer.Write(Session("HoCode"))
             writer.Write("';" & vbCrLf & "                var usCode = '")
             writer.Write(Session("UserCode"))
             writer.Write("';" & vbCrLf & "                var usname = '")
             writer.Write(Session("UserName"))
-            ' This slice is 43774 characters long, ending at 65794. It holds most of the click
-            ' handlers.
-            Me.WriteUTF8ResourceString(writer, 22020, 43774, True)
+            ' This slice is 311 characters long, ending at 5228. It opens the Search Options click
+            ' handler.
+            Me.WriteUTF8ResourceString(writer, 4917, 311, True)
             writer.Write(ddlType.ClientID)
             writer.Write(" option:selected"").val();" & vbCrLf & "                var ddlCustomer = $(""#")
             writer.Write(ddlCustomer.ClientID)
@@ -124,11 +125,11 @@ Namespace ASP
             writer.Write(ddlBillSerial.ClientID)
             ' HoCode and UserCode here become paramData. That object is posted with the
             ' bill-cancel backup request to GetIpBillCancelData.
-            Me.WriteUTF8ResourceString(writer, 65794, 20003, True)
+            Me.WriteUTF8ResourceString(writer, 5437, 3391, True)
             writer.Write(Session("HoCode"))
             writer.Write("';" & vbCrLf & "                            paramData.uscode = '")
             writer.Write(Session("UserCode"))
-            Me.WriteUTF8ResourceString(writer, 85797, 10050, True)
+            Me.WriteUTF8ResourceString(writer, 8929, 9120, True)
         End Sub
 
         <DebuggerNonUserCode()>
@@ -383,9 +384,9 @@ Namespace ASP
             parser.AddParsedSubObject(BuildSpan8())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    "))
             parser.AddParsedSubObject(BuildDdlBillSerial())
-            ' This slice is 344 characters, from 95847 to 96191. It closes the filter panel
+            ' This slice is 9 characters, from 21219 to 21228. It closes the filter panel
             ' markup.
-            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(95847, 344, True))
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(21219, 9, True))
         End Sub
 
         <DebuggerNonUserCode()>
@@ -547,9 +548,9 @@ Namespace ASP
             Dim parser As IParserAccessor = container
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                <table style=""width: 100%; margin-top: 10px; height: 130px"">" & vbCrLf & "                    "))
             parser.AddParsedSubObject(BuildTrSum())
-            ' This slice is 440 characters, from 96191 to 96631. It sits between the Summary row
+            ' This slice is 17 characters, from 21859 to 21876. It sits between the Summary row
             ' and the Topup row.
-            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(96191, 440, True))
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(21859, 17, True))
             parser.AddParsedSubObject(BuildTrTopup())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                    "))
             parser.AddParsedSubObject(BuildTrRecipt())
@@ -643,17 +644,17 @@ Namespace ASP
             parser.AddParsedSubObject(BuildReleaseRC())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    "))
             parser.AddParsedSubObject(BuildReleaseVSC())
-            ' The three resource slices in this method are contiguous with the earlier ones: 96631
-            ' to 97996, 97996 to 104243, and 104243 to 104530.
-            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(96631, 1365, True))
+            ' The three resource slices in this method follow the markup: 18271 to 18276, 21269
+            ' to 21274, and 23697 to 23902.
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(18271, 5, True))
             parser.AddParsedSubObject(BuildUpdatepanel_Master1())
-            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(97996, 6247, True))
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(21269, 5, True))
             parser.AddParsedSubObject(BuildUpPrint())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    </div>" & vbCrLf & "    <div id=""divConfirmation"" title=""Confirmation"" style=""width: 20%; text-align: center; padding-top: 3%; padding-bottom: 2%; font-size: 12px; font-weight: bold; display: none;"">" & vbCrLf & "    </div>" & vbCrLf & "    " & vbCrLf & "    "))
             parser.AddParsedSubObject(BuildHidBkslno())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "    "))
             parser.AddParsedSubObject(BuildBtVisitCancel())
-            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(104243, 287, True))
+            parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(23697, 205, True))
             parser.AddParsedSubObject(BuildTxtReason())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "                </td>" & vbCrLf & "            </tr>" & vbCrLf & "            <tr>" & vbCrLf & "                <td width=""20%"">Authority" & vbCrLf & "                </td>" & vbCrLf & "                <td>" & vbCrLf & "                    "))
             parser.AddParsedSubObject(BuildDdlAuthority())
