@@ -282,7 +282,7 @@ Partial Class OP_OutPatientHome
                             lstOfDTO.Clear()
                             For i As Integer = 0 To dtReceipt.Rows.Count - 1
                                 Dim objRm As New ReceiptDTO
-                                objRm.Rpc_Code = IIf(IsDBNull(dtReceipt.Rows(0)("Rpc_Code")), "", dtReceipt.Rows(0)("Rpc_Code"))
+                                objRm.Rpc_Code = IIf(IsDBNull(dtReceipt.Rows(i)("Rpc_Code")), "", dtReceipt.Rows(i)("Rpc_Code"))
                                 lstOfDTO.Add(objRm)
                             Next
                             Dim dtOpBill As New DataTable
