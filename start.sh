@@ -48,7 +48,7 @@ echo $! > "$RUN/mono.pid"
 nginx -p "$RUN" -c "$RUN/nginx.conf" -e "$RUN/error.log"
 
 for i in $(seq 60); do
-    curl -s -o /dev/null "http://127.0.0.1:$PORT/Login.aspx" && { echo "Site at http://127.0.0.1:$PORT/ (database $SITE/App_Data/opd.db)"; exit 0; }
+    curl -sf -o /dev/null "http://127.0.0.1:$PORT/Login.aspx" && { echo "Site at http://127.0.0.1:$PORT/ (database $SITE/App_Data/opd.db)"; exit 0; }
     sleep 1
 done
 echo "The site did not answer; see $RUN/mono.log and $RUN/error.log" >&2

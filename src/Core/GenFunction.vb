@@ -9,7 +9,7 @@ Namespace Cylaza.Mediware.CAS.Core
         ''' </summary>
         Public Sub CheckSession()
             Dim context As HttpContext = HttpContext.Current
-            If context.Session Is Nothing OrElse context.Session("UserCode") Is Nothing Then
+            If context.Session("UserCode") Is Nothing Then
                 context.Response.Redirect("~/Login.aspx")
             End If
         End Sub
