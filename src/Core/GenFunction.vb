@@ -21,8 +21,6 @@ Namespace Cylaza.Mediware.CAS.Core
         Public Sub AddToLogFile(sMessage As String, ex As Exception, sPageName As String, sUserCode As String)
             Dim sbLog As New StringBuilder
             sbLog.Append(DateTime.Now.ToString("dd/MM/yyyy HH:mm:ss")).Append(" ").Append(sMessage)
-            If sPageName <> "" Then sbLog.Append(" Page : ").Append(sPageName)
-            If sUserCode <> "" Then sbLog.Append(" User : ").Append(sUserCode)
             If ex IsNot Nothing Then sbLog.AppendLine().Append(ex.ToString())
             sbLog.AppendLine()
             IO.File.AppendAllText(HostingEnvironment.MapPath(ConfigurationManager.AppSettings("LogFile")), sbLog.ToString())

@@ -8,9 +8,14 @@ Public Class Site
     Public ReadOnly Client As New HttpClient(New HttpClientHandler With {.AllowAutoRedirect = False, .CookieContainer = New CookieContainer()}) With {
         .BaseAddress = New Uri(Environment.GetEnvironmentVariable("OPD_URL"))}
 
+    Private Shared Function Connection() As SqliteConnection
+        Dim con As New SqliteConnection("Data Source=" & Environment.GetEnvironmentVariable("OPD_DB") & ";Version=3")
+        con.Open()
+        Return con
+    End Function
+
     Public Shared Sub Db(sql As String)
-        Using con As New SqliteConnection("Data Source=" & Environment.GetEnvironmentVariable("OPD_DB") & ";Version=3")
-            con.Open()
+        Using con As SqliteConnection = Connection()
             Using cmd As New SqliteCommand(sql, con)
                 cmd.ExecuteNonQuery()
             End Using
@@ -18,8 +23,7 @@ Public Class Site
     End Sub
 
     Public Shared Function Query(sql As String) As String
-        Using con As New SqliteConnection("Data Source=" & Environment.GetEnvironmentVariable("OPD_DB") & ";Version=3")
-            con.Open()
+        Using con As SqliteConnection = Connection()
             Using cmd As New SqliteCommand(sql, con), reader = cmd.ExecuteReader()
                 Dim rows As New List(Of String)
                 While reader.Read()
