@@ -70,8 +70,11 @@ Namespace ASP
         Private Sub RenderHeadContent(ByVal writer As HtmlTextWriter, ByVal parameterContainer As Control)
             Me.WriteUTF8ResourceString(writer, 220, 19, True)
             ' Request("App") goes into the src attribute of the script tag, so it is
-            ' attribute-encoded here. It supplies the path prefix for Scripts/OP/ophome.js.
-            writer.Write(HttpUtility.HtmlAttributeEncode(Request("App")))
+            ' attribute-encoded here. It supplies the path prefix for Scripts/OP/ophome.js: only a
+            ' path of this site is taken (no scheme, host or leading //), anything else is dropped.
+            Dim sApp As String = Request("App")
+            If sApp IsNot Nothing AndAlso Not RegularExpressions.Regex.IsMatch(sApp, "^(?!//)[\w./~-]*$") Then sApp = ""
+            writer.Write(HttpUtility.HtmlAttributeEncode(sApp))
             Me.WriteUTF8ResourceString(writer, 293, 304, True)
             ' This lands inside a quoted JavaScript string as CounterCode. If the session value is
             ' missing, nothing is written and the script gets ''.

@@ -37,5 +37,11 @@ Public Class HomePageTests
             Replace("<%= ddlBillSerial.ClientID %>", "ctl00_DoctorContentPlaceHolder_ddlBillSerial").
             Replace("<%= ddlType.ClientID %>", "ctl00_DoctorContentPlaceHolder_ddlType")
         Assert.Contains(head, page)
+
+        ' The App prefix of the page's script is a path of this site; a link that points it at
+        ' another host loads the script from here.
+        Dim signedIn As Site = Site.SignedIn("HU1", "HH1")
+        Assert.Contains("<script src='../Scripts/OP/ophome.js'", signedIn.Client.GetStringAsync("/OP/OPHome.aspx?App=../").Result)
+        Assert.Contains("<script src='Scripts/OP/ophome.js'", signedIn.Client.GetStringAsync("/OP/OPHome.aspx?App=https://other.example/").Result)
     End Sub
 End Class
