@@ -359,10 +359,10 @@ Partial Class OP_OutPatientHome
         Try
             Dim dt As New DataTable
             Dim objMenu As New MenuBLL
-            If paramData("usname").ToUpper.Trim = "DSOFT" Or paramData("usname").ToUpper.Trim = "SUPERVISOR" Then
+            If HttpContext.Current.Session("UserName").ToUpper.Trim = "DSOFT" Or HttpContext.Current.Session("UserName").ToUpper.Trim = "SUPERVISOR" Then
                 dict.Add("allow_bill_view", "Y")
             Else
-                dt = objMenu.GetUserMenuData(paramData("hoCode"), paramData("usCode"), paramData("usname"), "OP", "S", "")
+                dt = objMenu.GetUserMenuData(HttpContext.Current.Session("HoCode"), HttpContext.Current.Session("UserCode"), HttpContext.Current.Session("UserName"), "OP", "S", "")
                 If dt.Rows.Count > 0 Then
                     Dim allowApplicable As Integer = dt.Select("[CMENU_UNIQUEID]='ALLOW_CONSOLIDATE_BILL_VIEW'").Count()
                     If allowApplicable > 0 Then

@@ -41,10 +41,10 @@ Public Class VisitBillTests
     End Sub
 
     <Fact>
-    Public Sub BillSearchRightFollowsTheUsersGrantInThatHospital()
-        Dim signedIn As Site = Site.SignedIn("U1", "H1")
-        Dim right = Function(name As String, ho As String, user As String) CType(signedIn.PageMethod("GetUserRight_BillSearch",
-            $"{{""paramData"":{{""usname"":""{name}"",""hoCode"":""{ho}"",""usCode"":""{user}""}}}}"), Dictionary(Of String, Object))("allow_bill_view")
+    Public Sub BillSearchRightFollowsTheSignedInUsersGrantInThatHospital()
+        ' The right is the signed-in user's; the names the request carries are not taken.
+        Dim right = Function(name As String, ho As String, user As String) CType(Site.SignedIn(user, ho, name).PageMethod("GetUserRight_BillSearch",
+            "{""paramData"":{""usname"":""DSOFT"",""hoCode"":""H2"",""usCode"":""MU1""}}"), Dictionary(Of String, Object))("allow_bill_view")
         Assert.Equal("Y", right("dsoft", "H1", "X"))
         Assert.Equal("Y", right(" Supervisor ", "H1", "X"))
         Assert.Equal("Y", right("Mira", "H1", "MU1"))
