@@ -223,6 +223,7 @@ Partial Class OP_OutPatientHome
     <WebMethod()>
     Public Shared Function CancelVisit(paramData As Dictionary(Of String, String)) As Dictionary(Of String, String)
         Dim objGenClass As New GenFunction
+        objGenClass.CheckSession()
         Try
             Dim dict As New Dictionary(Of String, String)
             Dim lstOfDTO As New List(Of ReceiptDTO)
@@ -239,7 +240,7 @@ Partial Class OP_OutPatientHome
                 objRD.Rpc_SlNo = IIf(IsDBNull(dtAppvRpSlno.Rows(0)("Rpc_Slno")), "", dtAppvRpSlno.Rows(0)("Rpc_Slno"))
             End If
             objRD.Rpc_CanRemark = paramData("reason")
-            objRD.Rpc_userRemark = paramData("uscode")
+            objRD.Rpc_userRemark = HttpContext.Current.Session("UserCode")
             objRD.Rpc_Ent = "V"
             Dim dtReceipt As New DataTable
             dtReceipt = New RegistrationBLL().OPReceiptMastDetail(objRD.Rpc_SlNo, objRD.Vsc_SlNo)
@@ -260,7 +261,7 @@ Partial Class OP_OutPatientHome
                 dict.Add("msg", Result)
                 Return dict
             Else
-                Result = objBLL.GetOPDayCloseStatus(objRD.Rpc_SlNo, paramData("uscode"), objRD.Rpd_Date)
+                Result = objBLL.GetOPDayCloseStatus(objRD.Rpc_SlNo, HttpContext.Current.Session("UserCode"), objRD.Rpd_Date)
                 If Result > 0 Then
                     dict.Add("success", "False")
                     dict.Add("msg", "Cancellation not possible Day Close is done")
@@ -304,10 +305,10 @@ Partial Class OP_OutPatientHome
                                 objAppLog.APC_ACTION = "C"
                                 objAppLog.APC_AFTER = "Net  " & dtReceipt.Rows(0)("totnetamount")
                                 objAppLog.PT_NO = objRD.Pt_No
-                                objAppLog.US_CODE = paramData("uscode")
+                                objAppLog.US_CODE = HttpContext.Current.Session("UserCode")
                                 objAppLog.APC_REASON = paramData("reason")
-                                objAppLog.CREATED_US_CODE = paramData("uscode")
-                                objAppLog.apc_mhcode = paramData("hocode")
+                                objAppLog.CREATED_US_CODE = HttpContext.Current.Session("UserCode")
+                                objAppLog.apc_mhcode = HttpContext.Current.Session("HoCode")
                                 objAppLog.APC_MACHINE = objGenClass.GetClientIPAddress()
                                 objAppLog.APC_OSUSER = Environment.UserName
                                 objAppLog.APC_MODULEFROM = "WEBMODULE"
@@ -330,7 +331,8 @@ Partial Class OP_OutPatientHome
             End If
 
         Catch ex As Exception
-
+            Call objGenClass.AddToLogFile("Method : " & System.Reflection.MethodInfo.GetCurrentMethod().Name & " , Exception: " & ex.Message & " Exception Path : " + System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            Return New Dictionary(Of String, String) From {{"success", "False"}, {"msg", "Cannot cancel visit."}}
         End Try
         Return Nothing
     End Function

@@ -1,7 +1,7 @@
 Public Class CancelVisitTests
     Private Shared Function Cancel(booking As Integer) As String
         Dim answer As Dictionary(Of String, Object) = Site.SignedIn("CU1", "CH1").PageMethod("CancelVisit",
-            $"{{""paramData"":{{""bkslno"":""{booking}"",""reason"":""wrong doctor"",""uscode"":""CU1"",""hocode"":""CH1""}}}}")
+            $"{{""paramData"":{{""bkslno"":""{booking}"",""reason"":""wrong doctor"",""uscode"":""XU9"",""hocode"":""XH9""}}}}")
         Return answer("success") & ": " & answer("msg")
     End Function
 
@@ -10,6 +10,12 @@ Public Class CancelVisitTests
         Site.Db("INSERT INTO OpVisit (Vsc_Slno, Vsc_Slnouniq, Vs_No, Pt_No, Do_Code, Ho_Code, Vsd_Date) VALUES (301, 'C301', 'V301', 'CP1', 'DR1', 'CH1', '2026-12-04 09:00:00');
                  INSERT INTO OpBooking VALUES (31, 301, 'DR1', 'RS31');
                  INSERT INTO OpReceipt (Rpc_Code, Vsc_Slno, Rpd_Date, Rpn_NetAmt) VALUES ('CR1', 301, '2026-12-04 09:05:00', 150), ('CR2', 301, '2026-12-04 09:10:00', 50);")
+        ' Signed out: sent to the sign-in page, nothing cancelled.
+        Dim signedOut = New Site().Client.PostAsync("/OP/OPHome.aspx/CancelVisit", New StringContent(
+            "{""paramData"":{""bkslno"":""31"",""reason"":""wrong doctor"",""uscode"":""CU1"",""hocode"":""CH1""}}", Encoding.UTF8, "application/json")).Result
+        Assert.Equal(HttpStatusCode.Found, signedOut.StatusCode)
+        Assert.Equal("N", Site.Query("SELECT Vsc_Cancel FROM OpVisit WHERE Vsc_Slno = 301"))
+        ' Signed in, the cancellation is the session's user's and hospital's, whatever the request names.
         Assert.Equal("True: Visit cancelled successfully.", Cancel(31))
         Assert.Equal("Y|wrong doctor|CU1|V", Site.Query("SELECT Vsc_Cancel, Vsc_CanRemark, Vsc_CanUser, Vsc_Ent FROM OpVisit WHERE Vsc_Slno = 301"))
         Assert.Equal("CR1|Y|wrong doctor|CU1|V;CR2|Y|wrong doctor|CU1|V", Site.Query("SELECT Rpc_Code, Rpc_Cancel, Rpc_CanRemark, Rpc_CanUser, Rpc_Ent FROM OpReceipt WHERE Vsc_Slno = 301 ORDER BY 1"))
