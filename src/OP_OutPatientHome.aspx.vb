@@ -70,18 +70,18 @@ Partial Class OP_OutPatientHome
         Dim objGenFun As New GenFunction
         Dim dteFromDate As DateTime
         Dim dteToDate As DateTime
-        Dim sHosCode As String = ""
+        Dim sToDate As String = ""
         If paramData("opdate") = "" Then
             dteFromDate = DateTime.Today
         ElseIf Not objGenFun.ConvertToDate(paramData("opdate"), dteFromDate, "dd/MM/yyyy") Then
             dteFromDate = DateTime.Today
         End If
-        If sHosCode = "" Then
+        If sToDate = "" Then
 
 
             dteToDate = dteFromDate
 
-        ElseIf Not objGenFun.ConvertToDate(sHosCode, dteToDate, "dd/MM/yyyy") Then
+        ElseIf Not objGenFun.ConvertToDate(sToDate, dteToDate, "dd/MM/yyyy") Then
             dteToDate = dteFromDate
 
         End If
@@ -111,18 +111,18 @@ Partial Class OP_OutPatientHome
         Dim objGenFun As New GenFunction
         Dim dteFromDate As DateTime
         Dim dteToDate As DateTime
-        Dim sHosCode As String = ""
+        Dim sToDate As String = ""
         If paramData("opdate") = "" Then
             dteFromDate = DateTime.Today
         ElseIf Not objGenFun.ConvertToDate(paramData("opdate"), dteFromDate, "dd/MM/yyyy") Then
             dteFromDate = DateTime.Today
         End If
-        If sHosCode = "" Then
+        If sToDate = "" Then
 
 
             dteToDate = dteFromDate
 
-        ElseIf Not objGenFun.ConvertToDate(sHosCode, dteToDate, "dd/MM/yyyy") Then
+        ElseIf Not objGenFun.ConvertToDate(sToDate, dteToDate, "dd/MM/yyyy") Then
             dteToDate = dteFromDate
 
         End If
