@@ -24,7 +24,6 @@ Partial Class OP_OutPatientHome
 
         Dim ObjFeedBack As New PFeedBackDto
         Dim ObjPatientFeedBackBLL As New PatientFeedBackBLL
-        Dim objGenFun As New GenFunction
         ObjFeedBack.FeedBackSlNo = spfbSlNo
         ObjFeedBack.ClosedStatus = False
         ObjFeedBack.CancelledStatus = True
@@ -65,7 +64,6 @@ Partial Class OP_OutPatientHome
 
         Dim objOPBillBLL As New OPBillBLL
         Dim dtDashboard As New DataTable
-        Dim dtUserHospital As New DataTable
         Dim sbDashboard As New StringBuilder
         Dim objGenFun As New GenFunction
         Dim dteFromDate As DateTime
@@ -106,7 +104,6 @@ Partial Class OP_OutPatientHome
     Public Shared Function TodayPatientcount(paramData As Dictionary(Of String, String)) As String
         Dim objOPBillBLL As New OPBillBLL
         Dim dtDashboard As New DataTable
-        Dim dtUserHospital As New DataTable
         Dim sbDashboard As New StringBuilder
         Dim objGenFun As New GenFunction
         Dim dteFromDate As DateTime
