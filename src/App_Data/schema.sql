@@ -1,7 +1,6 @@
 -- The outpatient home page's tables (SQLite). Dates are stored as text, 'yyyy-MM-dd HH:mm:ss'.
 -- Y/N flags are 'Y' or 'N'.
 
-CREATE TABLE Hospital (Ho_Code TEXT PRIMARY KEY, Hoc_Name TEXT NOT NULL);
 CREATE TABLE Doctor (Do_Code TEXT PRIMARY KEY, Doc_Name TEXT NOT NULL);
 CREATE TABLE Customer (Cu_Code TEXT PRIMARY KEY, Cuc_Name TEXT NOT NULL);
 CREATE TABLE BillSerial (Bl_Code TEXT PRIMARY KEY, Blc_Desc TEXT NOT NULL);
@@ -15,7 +14,7 @@ CREATE TABLE DiscountAuthorityUser (
 
 -- The menu rights granted to a user in a hospital, by module (OP, ...) and menu type.
 CREATE TABLE UserMenuRight (
-    HO_CODE TEXT NOT NULL REFERENCES Hospital,
+    HO_CODE TEXT NOT NULL,
     US_CODE TEXT NOT NULL,
     MODULE TEXT NOT NULL,
     MENU_TYPE TEXT NOT NULL,
@@ -27,7 +26,7 @@ CREATE TABLE OpVisit (
     Vs_No TEXT NOT NULL,
     Pt_No TEXT NOT NULL,
     Do_Code TEXT NOT NULL REFERENCES Doctor,
-    Ho_Code TEXT NOT NULL REFERENCES Hospital,
+    Ho_Code TEXT NOT NULL,
     Vsd_Date DATETIME NOT NULL,
     Vsc_Consulted TEXT NOT NULL DEFAULT 'N',
     Vsc_Cancel TEXT NOT NULL DEFAULT 'N',
