@@ -5,7 +5,7 @@
 # Stop it with: bash stop.sh (same SITE).
 set -euo pipefail
 cd "$(dirname "$0")"
-PORT=${PORT:-${1:-8080}}
+PORT=${PORT:-8080}
 FCGI_PORT=${FCGI_PORT:-$((PORT + 1000))}
 SITE=$(realpath -m "${SITE:-.site}")
 RUN=$SITE/run
